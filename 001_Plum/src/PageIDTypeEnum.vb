@@ -1,0 +1,4 @@
+Public Enum PageIDTypeEnum
+    文字
+    Barcode
+End Enum
