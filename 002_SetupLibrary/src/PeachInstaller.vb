@@ -24,7 +24,7 @@ Public Class PeachInstaller
         "/r ""LPT1:"" /m ""ValsaRa Picture Printer 1.5""  /f "
 
     Private Const SecurityArgs As String = "-q -m -ag Internet_Zone -site client.valsara.example FullTrust -n ValsaRa"
-    Private Const CasPol As String = "Microsoft.NET\Framework\v2.0.50727\CasPol.exe "
+    Private Const CasPol As String = "Microsoft.NET\Framework\v2.0.50727\CasPol.exe"
 
 #End Region
 
