@@ -9,7 +9,7 @@ Public Class DiagExe
         Dim res As DialogResult = form.ShowDialog()
 
         '表示
-        pbForm.setVisibleInner(True)
+        pbForm.setVisible(True)
         Return res
     End Function
 
@@ -36,7 +36,7 @@ Public Class DiagExe
         m.Invoke(obj, ps)
 
         '表示
-        pbForm.setVisibleInner(True)
+        pbForm.setVisible(True)
     End Sub
 End Class
 End Namespace

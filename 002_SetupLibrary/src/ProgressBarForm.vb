@@ -88,7 +88,7 @@ Public Class ProgressBarForm
 
         Me.TopMost = True
 
-        Me.ShowDialog()
+        Application.Run(Me)
     End Sub
 
     Public Property Callback() As ProgressCallbackInterface

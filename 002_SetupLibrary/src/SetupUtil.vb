@@ -83,7 +83,7 @@ Public Class SetupUtil
         Dim pi As System.Diagnostics.ProcessStartInfo =
                     New System.Diagnostics.ProcessStartInfo()
         pi.WorkingDirectory = dir
-        pi.FileName = exeFile
+        pi.FileName = System.IO.Path.Combine(dir, exeFile)
         Dim myProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(pi)
         ' Blocks until the program exits; ExitCode is only valid afterwards.
         myProcess.WaitForExit()
