@@ -62,28 +62,19 @@ Public Class InstallerTests
 
     <Fact>
     Public Sub WizardGoesToEachVisualStudioFolder()
-        Dim products() As String = {"VisualStudio", "VCExpress"}
         Dim locations() As String = {NewFolder(), NewFolder()}
-        Dim made() As Boolean = products.Select(Function(p) Registry.CurrentUser.OpenSubKey("Software\Microsoft\" & p) Is Nothing).ToArray()
-        Try
-            For i As Integer = 0 To 1
-                Registry.CurrentUser.CreateSubKey("Software\Microsoft\" & products(i) & "\9.0").SetValue("VisualStudioLocation", locations(i))
-            Next
-            Dim dir As String = InstallWizard()
-            Dim location As String = dir.Substring(0, dir.Length - 1)
-            Assert.Equal("Param=""ABSOLUTE_PATH = " & location & """", File.ReadAllText(dir & "MachPluginWizard.vsz").Trim())
-            Assert.Equal("var dir = '" & location.Replace("\", "\\") & "';", File.ReadAllText(dir & "Scripts/1033/default.js").Trim())
-            AssertWizardCopied(Path.Combine(locations(0), "Wizards"))
-            AssertWizardCopied(Path.Combine(locations(1), "Wizards"))
-        Finally
-            For i As Integer = 0 To 1
-                If made(i) Then
-                    Registry.CurrentUser.DeleteSubKeyTree("Software\Microsoft\" & products(i))
-                Else
-                    Registry.CurrentUser.DeleteSubKey("Software\Microsoft\" & products(i) & "\9.0", False)
-                End If
-            Next
-        End Try
+        WithKey(Registry.CurrentUser, "Software\Microsoft\VisualStudio\9.0",
+            Sub(vs) WithKey(Registry.CurrentUser, "Software\Microsoft\VCExpress\9.0",
+                Sub(vc)
+                    vs.SetValue("VisualStudioLocation", locations(0))
+                    vc.SetValue("VisualStudioLocation", locations(1))
+                    Dim dir As String = InstallWizard()
+                    Dim location As String = dir.Substring(0, dir.Length - 1)
+                    Assert.Equal("Param=""ABSOLUTE_PATH = " & location & """", File.ReadAllText(dir & "MachPluginWizard.vsz").Trim())
+                    Assert.Equal("var dir = '" & location.Replace("\", "\\") & "';", File.ReadAllText(dir & "Scripts/1033/default.js").Trim())
+                    AssertWizardCopied(Path.Combine(locations(0), "Wizards"))
+                    AssertWizardCopied(Path.Combine(locations(1), "Wizards"))
+                End Sub))
     End Sub
 
     <Fact>

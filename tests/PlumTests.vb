@@ -1,4 +1,5 @@
 Imports System.Xml.Linq
+Imports Microsoft.Win32
 Imports Plum
 
 Public Class PlumTests
@@ -31,6 +32,16 @@ Public Class PlumTests
         gc.URL = "changed"
         Assert.Same(gc, GlobalConfig.generate())
         Assert.Equal("", GlobalConfig.generate(True).URL)
+    End Sub
+
+    ' Only a program of version 6.0 checks the spool folder; the test host is another version.
+    <Fact>
+    Public Sub CheckSpoolPassesOutsideVersionSix()
+        Dim key As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Print\Printers\" & GlobalConfig.generate(True).BMPPrinter
+        WithKey(Registry.LocalMachine, key, Sub(k)
+                                                k.SetValue("SpoolDirectory", "")
+                                                Assert.True(ConfigTools.CheckSpool())
+                                            End Sub)
     End Sub
 
 End Class

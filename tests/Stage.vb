@@ -1,4 +1,5 @@
 Imports System.Net
+Imports Microsoft.Win32
 Imports System.Threading
 
 ' Forms and the process-wide current folder and environment are shared: one test at a time.
@@ -69,6 +70,20 @@ Public Module Stage
             Thread.Sleep(100)
         Next
         Assert.True(condition())
+    End Sub
+
+    ' Runs action with the key made under root, then removes every key that this made.
+    Public Sub WithKey(ByVal root As RegistryKey, ByVal path As String, ByVal action As Action(Of RegistryKey))
+        Dim parts() As String = path.Split("\"c)
+        Dim kept As Integer = 0
+        While kept < parts.Length AndAlso root.OpenSubKey(String.Join("\", parts, 0, kept + 1)) IsNot Nothing
+            kept += 1
+        End While
+        Try
+            action(root.CreateSubKey(path))
+        Finally
+            If kept < parts.Length Then root.DeleteSubKeyTree(String.Join("\", parts, 0, kept + 1))
+        End Try
     End Sub
 
     Public Function Find(Of T As Control)(ByVal parent As Control, ByVal name As String) As T
