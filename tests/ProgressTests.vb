@@ -23,7 +23,6 @@ Public Class ProgressTests
     Private Shared Function StartProgress() As ProgressBarForm
         Dim pb As ProgressBarForm = ProgressBarForm.generate()
         pb.start()
-        WaitFor(Function() pb.IsHandleCreated AndAlso pb.Visible)
         Return pb
     End Function
 

@@ -17,6 +17,7 @@ Public Class ProgressBarForm
 
     Private mCallback As ProgressCallbackInterface
     Private mThread As Thread = Nothing
+    Private mShown As New ManualResetEvent(False)
 
     Private Shared singleton As ProgressBarForm
 
@@ -49,6 +50,8 @@ Public Class ProgressBarForm
 
         mThread = New Thread(AddressOf Me.showProgress)
         mThread.Start()
+        ' 表示されるまで待つ (作成中にスレッドを Abort すると Mono が落ちる)
+        mShown.WaitOne()
 
     End Sub
 
@@ -89,6 +92,10 @@ Public Class ProgressBarForm
         Me.TopMost = True
 
         Application.Run(Me)
+    End Sub
+
+    Private Sub ProgressBarForm_Shown(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Shown
+        mShown.Set()
     End Sub
 
     Public Property Callback() As ProgressCallbackInterface
