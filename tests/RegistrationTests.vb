@@ -12,15 +12,16 @@ Public Class RegistrationTests
     End Function
 
     ' Fills the form and clicks the register button, closing each message box.
-    Private Shared Sub Register(ByVal f As NewAccountForm, ByVal mail As String, ByVal pass As String, ByVal passAgain As String)
+    Private Shared Sub Register(ByVal f As NewAccountForm, ByVal mail As String, ByVal pass As String, ByVal passAgain As String,
+                                Optional ByVal familyKana As String = "ヤマダ", Optional ByVal firstKana As String = "ハナコ")
         f.Show()
         Find(Of TextBox)(f, "TextBoxAddr").Text = mail
         Find(Of TextBox)(f, "TextBoxPass").Text = pass
         Find(Of TextBox)(f, "TextBoxPassR").Text = passAgain
         Find(Of TextBox)(f, "TextBoxFamily").Text = "山田"
-        Find(Of TextBox)(f, "TextBoxFamilyKana").Text = "ヤマダ"
+        Find(Of TextBox)(f, "TextBoxFamilyKana").Text = familyKana
         Find(Of TextBox)(f, "TextBoxFirstName").Text = "花子"
-        Find(Of TextBox)(f, "TextBoxFirstNameKana").Text = "ハナコ"
+        Find(Of TextBox)(f, "TextBoxFirstNameKana").Text = firstKana
         Using Answering(Sub(m) If IsMessageBox(m) Then m.Close())
             Find(Of Button)(f, "Button1").PerformClick()
         End Using
@@ -41,6 +42,12 @@ Public Class RegistrationTests
             Assert.Equal(Drawing.Color.Red, Find(Of Label)(f, label).ForeColor)
         Next
         Assert.Equal(posts, PostCount())
+
+        Register(f, "kana@example.com", "secret", "secret", "", "")
+        Assert.Equal(posts, PostCount())
+        For Each label As String In {"Label12", "Label14"}
+            Assert.Equal(Drawing.Color.Red, Find(Of Label)(f, label).ForeColor)
+        Next
         f.Close()
     End Sub
 

@@ -138,9 +138,9 @@ Public Class NewAccountForm
 
         Public Function CheckAll() As Boolean
 
-            ' VB And evaluates all four checks rather than stopping at the first failure, so every
+            ' VB And evaluates all six checks rather than stopping at the first failure, so every
             ' failing field's label turns red in a single pass.
-            If MailFormCheck() And PasswordCheck() And FamilyNameCheck() And NameCheck() Then Return True
+            If MailFormCheck() And PasswordCheck() And FamilyNameCheck() And KanaFamilyNameCheck() And NameCheck() And KanaNameCheck() Then Return True
             Return False
 
         End Function
