@@ -41,7 +41,8 @@ Public Class ProgressTests
         pb.Invoke(New MethodInvoker(AddressOf Find(Of Button)(pb, "Cancel").PerformClick))
         Assert.True(cb.Cancelled)
         WaitFor(Function() Not pb.Visible)
-        ProgressBarForm.staticFinish()
+        pb.finish()
+        Assert.NotSame(pb, ProgressBarForm.generate())
     End Sub
 
     <Fact>

@@ -73,7 +73,7 @@ Public Class ProgressBarForm
     Public Sub finish()
 
         If Not IsNothing(mThread) Then
-            If IsNothing(Me.Handle) Then
+            If Not Me.IsHandleCreated Then
                 Me.Dispose()
             Else
                 Me.Invoke(New disposeHandler(AddressOf Me.Dispose))
