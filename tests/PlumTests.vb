@@ -1,4 +1,7 @@
+Imports System.Reflection
+Imports System.Reflection.Emit
 Imports System.Xml.Linq
+Imports Microsoft.VisualBasic.ApplicationServices
 Imports Microsoft.Win32
 Imports Plum
 
@@ -42,6 +45,36 @@ Public Class PlumTests
                                                 k.SetValue("SpoolDirectory", "")
                                                 Assert.True(ConfigTools.CheckSpool())
                                             End Sub)
+    End Sub
+
+    ' My.Application.Info of Plum (this thread's) answers for a program of version 6.0 while check runs.
+    Private Shared Sub AsVersionSix(ByVal check As Action)
+        Dim app As Object = GetType(ConfigTools).Assembly.GetType("Plum.My.MyProject") _
+            .GetProperty("Application", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
+        Dim info As FieldInfo = GetType(ApplicationBase).GetFields(BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .First(Function(f) f.FieldType Is GetType(AssemblyInfo))
+        Dim six As New AssemblyName("VersionSix") With {.Version = New Version(6, 0)}
+        info.SetValue(app, New AssemblyInfo(AppDomain.CurrentDomain.DefineDynamicAssembly(six, AssemblyBuilderAccess.Run)))
+        Try
+            check()
+        Finally
+            info.SetValue(app, Nothing)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CheckSpoolInVersionSixWantsTheSpoolFolderSet()
+        Dim key As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Print\Printers\" & GlobalConfig.generate(True).BMPPrinter
+        AsVersionSix(Sub()
+                         Assert.False(ConfigTools.CheckSpool())
+                         WithKey(Registry.LocalMachine, key, Sub(k)
+                                                                 Assert.False(ConfigTools.CheckSpool())
+                                                                 k.SetValue("SpoolDirectory", "")
+                                                                 Assert.False(ConfigTools.CheckSpool())
+                                                                 k.SetValue("SpoolDirectory", "/var/spool/valsara")
+                                                                 Assert.True(ConfigTools.CheckSpool())
+                                                             End Sub)
+                     End Sub)
     End Sub
 
 End Class

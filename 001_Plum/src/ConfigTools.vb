@@ -28,10 +28,11 @@ Public Class ConfigTools
         Dim gc As GlobalConfig = GlobalConfig.generate()
         If p.Major = 6 AndAlso p.Minor = 0 Then
             Dim reg As String = "SOFTWARE\Microsoft\Windows NT\CurrentVersion\Print\Printers\" & gc.BMPPrinter
-            Dim r As RegistryKey = Registry.LocalMachine.OpenSubKey(reg)
-            If r.GetValue("SpoolDirectory").Equals("") Then
-                Return False
-            End If
+            Using r As RegistryKey = Registry.LocalMachine.OpenSubKey(reg)
+                If r Is Nothing OrElse r.GetValue("SpoolDirectory", "").Equals("") Then
+                    Return False
+                End If
+            End Using
 
         End If
         Return True
