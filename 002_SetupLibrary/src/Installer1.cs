@@ -92,23 +92,24 @@ namespace SetupLibrary {
 			String line, installLocation;
 			String installFile = installDir + fileSpec + fromExt;
 			String destFile = installDir + fileSpec + toExt;
-			StreamReader rd = File.OpenText(installFile);
-			StreamWriter wr = File.CreateText(destFile);
-			// TARGETDIR must end in exactly one separator, which is dropped here; e.g.
-			// "C:\Tools\Wiz\" becomes "C:\Tools\Wiz". An empty value throws.
-			installLocation = installDir.Substring(0, installDir.Length - 1);
-			if (dblBack) {
-				// For example, "C:\Tools" becomes "C:\\Tools". Only the script copy gets doubled
-				// backslashes.
-				installLocation = installLocation.Replace("\\", "\\\\");
+			using (StreamReader rd = File.OpenText(installFile))
+			using (StreamWriter wr = File.CreateText(destFile)) {
+				// TARGETDIR must end in exactly one separator, which is dropped here; e.g.
+				// "C:\Tools\Wiz\" becomes "C:\Tools\Wiz". An empty value throws.
+				installLocation = installDir.Substring(0, installDir.Length - 1);
+				if (dblBack) {
+					// For example, "C:\Tools" becomes "C:\\Tools". Only the script copy gets doubled
+					// backslashes.
+					installLocation = installLocation.Replace("\\", "\\\\");
+				}
+				while ((line = rd.ReadLine()) != null) {
+					line = line.Replace("[TARGETDIR]",
+											installLocation);
+					wr.WriteLine(line);
+				}
+				rd.Close();
+				wr.Close();
 			}
-			while ((line = rd.ReadLine()) != null) {
-				line = line.Replace("[TARGETDIR]",
-										installLocation);
-				wr.WriteLine(line);
-			}
-			rd.Close();
-			wr.Close();
 		}
 	}
 }

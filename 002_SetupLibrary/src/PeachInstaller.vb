@@ -139,18 +139,22 @@ Public Class PeachInstaller
             System.IO.Directory.SetCurrentDirectory(targetdir)
         End If
 
-        Dim proc As Process = System.Diagnostics.Process.Start(procName, args)
+        Dim proc As Process = Nothing
+        Try
+            proc = System.Diagnostics.Process.Start(procName, args)
 
-        With proc
-            .WaitForExit()
-            If Not .ExitCode.Equals(0) Then
-                Throw New Exception()
-            End If
-        End With
+            With proc
+                .WaitForExit()
+                If Not .ExitCode.Equals(0) Then
+                    Throw New Exception()
+                End If
+            End With
+        Finally
+            If proc IsNot Nothing Then proc.Dispose()
+            proc = Nothing
 
-        proc = Nothing
-
-        System.IO.Directory.SetCurrentDirectory(currdir)
+            System.IO.Directory.SetCurrentDirectory(currdir)
+        End Try
 
     End Sub
 

@@ -21,6 +21,7 @@ Public Class RegistForm
             Me.Hide()
             f = New NewAccountForm(mUrl)
             f.ShowDialog()
+            f.Dispose()
         End If
         ' Runs for either choice, after any account form is dismissed.
         Me.Close()

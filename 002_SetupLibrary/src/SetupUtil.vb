@@ -44,19 +44,21 @@ Public Class SetupUtil
 
                     Dim fos As New FileOutputStream(extPath)
 
-                    ' The Java stream API reads into SByte arrays, not Byte.
-                    Dim buffer(8191) As SByte
-                    Do
-                        Dim size As Integer = zis.read(buffer, 0, buffer.Length)
-                        ' read returns -1 at the end of the current entry.
-                        If size <= 0 Then
-                            Exit Do
-                        End If
-                        fos.write(buffer, 0, size)
+                    Try
+                        ' The Java stream API reads into SByte arrays, not Byte.
+                        Dim buffer(8191) As SByte
+                        Do
+                            Dim size As Integer = zis.read(buffer, 0, buffer.Length)
+                            ' read returns -1 at the end of the current entry.
+                            If size <= 0 Then
+                                Exit Do
+                            End If
+                            fos.write(buffer, 0, size)
 
-                    Loop
-
-                    fos.close()
+                        Loop
+                    Finally
+                        fos.close()
+                    End Try
                 End If
             Loop
         Catch e As Exception
@@ -84,11 +86,12 @@ Public Class SetupUtil
                     New System.Diagnostics.ProcessStartInfo()
         pi.WorkingDirectory = dir
         pi.FileName = System.IO.Path.Combine(dir, exeFile)
-        Dim myProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(pi)
-        ' Blocks until the program exits; ExitCode is only valid afterwards.
-        myProcess.WaitForExit()
-        '         myProcessの　ExitCodeプロパティに終了コードが設定される
-        Return myProcess.ExitCode
+        Using myProcess As System.Diagnostics.Process = System.Diagnostics.Process.Start(pi)
+            ' Blocks until the program exits; ExitCode is only valid afterwards.
+            myProcess.WaitForExit()
+            '         myProcessの　ExitCodeプロパティに終了コードが設定される
+            Return myProcess.ExitCode
+        End Using
     End Function
 
 End Class
