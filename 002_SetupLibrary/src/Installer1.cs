@@ -107,8 +107,6 @@ namespace SetupLibrary {
 											installLocation);
 					wr.WriteLine(line);
 				}
-				rd.Close();
-				wr.Close();
 			}
 		}
 	}

@@ -139,20 +139,17 @@ Public Class PeachInstaller
             System.IO.Directory.SetCurrentDirectory(targetdir)
         End If
 
-        Dim proc As Process = Nothing
         Try
-            proc = System.Diagnostics.Process.Start(procName, args)
+            Using proc As Process = System.Diagnostics.Process.Start(procName, args)
 
-            With proc
-                .WaitForExit()
-                If Not .ExitCode.Equals(0) Then
-                    Throw New Exception()
-                End If
-            End With
+                With proc
+                    .WaitForExit()
+                    If Not .ExitCode.Equals(0) Then
+                        Throw New Exception()
+                    End If
+                End With
+            End Using
         Finally
-            If proc IsNot Nothing Then proc.Dispose()
-            proc = Nothing
-
             System.IO.Directory.SetCurrentDirectory(currdir)
         End Try
 
