@@ -279,7 +279,7 @@ Public Class NewAccountForm
                 ' UploadValues posts the fields as a form and throws a WebException on any
                 ' non-success HTTP status, so reaching the next line means success. The response
                 ' body is ignored.
-                Dim ba As Byte() = cl.UploadValues(_url, nvc)
+                cl.UploadValues(_url, nvc)
                 Result = RegistResult.Success
             Catch e As System.Net.WebException
                 Dim res As HttpWebResponse = TryCast(e.Response, HttpWebResponse)
